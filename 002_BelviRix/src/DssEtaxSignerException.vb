@@ -1,0 +1,12 @@
+''' <summary>
+''' Derives from DssException, so a Catch of DssException also catches this type.
+''' </summary>
+Public Class DssEtaxSignerException
+    Inherits DssException
+    Public Sub New(ByVal message As String)
+        MyBase.New(message)
+    End Sub
+    Public Sub New(ByVal message As String, ByVal inner As Exception)
+        MyBase.New(message, inner)
+    End Sub
+End Class
