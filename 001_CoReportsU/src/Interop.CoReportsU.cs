@@ -22,6 +22,10 @@ namespace CoReportsU
         [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(15)]
         public virtual extern void ShiftPosition(int X, int Y, int Flags);
+        [System.Runtime.InteropServices.DispId(1)]
+        public virtual extern string Name { get; set; }
+        [System.Runtime.InteropServices.DispId(7)]
+        public virtual extern bool VisibleAtPrint { get; set; }
     }
 
     [System.Runtime.InteropServices.ComImport]
@@ -34,6 +38,10 @@ namespace CoReportsU
         [System.Runtime.InteropServices.DispId(-4)]
         [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType = "System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         public virtual extern System.Collections.IEnumerator GetEnumerator();
+        [System.Runtime.InteropServices.DispId(1)]
+        public virtual extern int Count { get; }
+        [System.Runtime.InteropServices.DispId(0)]
+        public virtual extern CrLayer this[object Index] { [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     [System.Runtime.InteropServices.ComImport]
@@ -62,6 +70,10 @@ namespace CoReportsU
         [System.Runtime.InteropServices.DispId(89)]
         [return: MarshalAs(UnmanagedType.Interface)]
         public virtual extern CrListCell get_CrListCell(int Column, int Row);
+        [System.Runtime.InteropServices.DispId(6)]
+        public virtual extern string Text { get; set; }
+        [System.Runtime.InteropServices.DispId(10)]
+        public virtual extern bool Visible { get; set; }
     }
 
     [System.Runtime.InteropServices.ComImport]
@@ -74,6 +86,10 @@ namespace CoReportsU
         [System.Runtime.InteropServices.DispId(-4)]
         [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType = "System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         public virtual extern System.Collections.IEnumerator GetEnumerator();
+        [System.Runtime.InteropServices.DispId(1)]
+        public virtual extern int Count { get; }
+        [System.Runtime.InteropServices.DispId(0)]
+        public virtual extern CrObject this[object Index] { [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     [System.Runtime.InteropServices.ComImport]
@@ -214,5 +230,202 @@ namespace CoReportsU
         [System.Runtime.InteropServices.TypeLibFunc(System.Runtime.InteropServices.TypeLibFuncFlags.FHidden)]
         [System.Runtime.InteropServices.DispId(50)]
         int PrintAllDocument([MarshalAs(UnmanagedType.BStr)] string DocumentPath, [MarshalAs(UnmanagedType.BStr)] string DocumentName);
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("16A1A7F6-B5E7-49DA-A103-CC334826F451")]
+    public interface ICrLayer
+    {
+        [System.Runtime.InteropServices.DispId(1)]
+        string Name { get; set; }
+        [System.Runtime.InteropServices.DispId(7)]
+        bool VisibleAtPrint { get; set; }
+        [System.Runtime.InteropServices.DispId(13)]
+        void MoveTop();
+        [System.Runtime.InteropServices.DispId(14)]
+        void MoveBottom();
+        [System.Runtime.InteropServices.DispId(15)]
+        void ShiftPosition(int X, int Y, int Flags);
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrLayerClass))]
+    [System.Runtime.InteropServices.Guid("75D067A8-1599-4C48-82DA-31CB1C4D476B")]
+    public interface CrLayer : ICrLayer
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("E6B224FE-4FA3-4181-B05C-67E67D3A33E7")]
+    public interface ICrLayers : System.Collections.IEnumerable
+    {
+        [System.Runtime.InteropServices.DispId(1)]
+        int Count { get; }
+        [System.Runtime.InteropServices.DispId(0)]
+        CrLayer this[object Index] { [return: MarshalAs(UnmanagedType.Interface)] get; }
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrLayersClass))]
+    [System.Runtime.InteropServices.Guid("699C5995-2297-44C7-B1B6-53C294B2199A")]
+    public interface CrLayers : ICrLayers
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("B9E23DCD-6625-46A2-AE0A-8CCD740D1F69")]
+    public interface ICrObject
+    {
+        [System.Runtime.InteropServices.DispId(6)]
+        string Text { get; set; }
+        [System.Runtime.InteropServices.DispId(10)]
+        bool Visible { get; set; }
+        [System.Runtime.InteropServices.DispId(82)]
+        void MoveTop();
+        [System.Runtime.InteropServices.DispId(83)]
+        void MoveBottom();
+        [System.Runtime.InteropServices.DispId(85)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        string get_ListText(int Column, int Row);
+        [System.Runtime.InteropServices.DispId(85)]
+        void set_ListText(int Column, int Row, [MarshalAs(UnmanagedType.BStr)] string p2);
+        [System.Runtime.InteropServices.DispId(89)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        CrListCell get_CrListCell(int Column, int Row);
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrObjectClass))]
+    [System.Runtime.InteropServices.Guid("0F413BCF-F275-4B9C-9D84-7888367B4A2A")]
+    public interface CrObject : ICrObject
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("DE88B495-9004-4170-98AE-F36F11029BC3")]
+    public interface ICrObjects : System.Collections.IEnumerable
+    {
+        [System.Runtime.InteropServices.DispId(1)]
+        int Count { get; }
+        [System.Runtime.InteropServices.DispId(0)]
+        CrObject this[object Index] { [return: MarshalAs(UnmanagedType.Interface)] get; }
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrObjectsClass))]
+    [System.Runtime.InteropServices.Guid("2510ABC5-BA45-46EF-87F1-81395D2CD4F9")]
+    public interface CrObjects : ICrObjects
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("81247D93-7245-4F91-88F9-7F5E59892D17")]
+    public interface CrListCell
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("E9F294DF-5E24-4B10-80E7-58AED05F1400")]
+    public interface ICrPdf417
+    {
+        [System.Runtime.InteropServices.DispId(32)]
+        void AddChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [System.Runtime.InteropServices.DispId(33)]
+        void RemoveChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [System.Runtime.InteropServices.DispId(34)]
+        void RemoveAllChild();
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrPdf417Class))]
+    [System.Runtime.InteropServices.Guid("A364E83A-A531-4B39-A02A-F179745E46E8")]
+    public interface CrPdf417 : ICrPdf417
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("734DC78E-09AD-48BE-8147-31D59325A682")]
+    public interface ICrQR
+    {
+        [System.Runtime.InteropServices.DispId(18)]
+        void AddChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [System.Runtime.InteropServices.DispId(19)]
+        void RemoveChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [System.Runtime.InteropServices.DispId(20)]
+        void RemoveAllChild();
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.CoClass(typeof(CrQRClass))]
+    [System.Runtime.InteropServices.Guid("B1A5EE67-E697-4487-A6C1-03A41CBB0A41")]
+    public interface CrQR : ICrQR
+    {
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("14A46858-0036-4285-A5B0-FD7DBE77E278")]
+    public interface CrForm
+    {
+        [System.Runtime.InteropServices.DispId(2)]
+        CrLayers CrLayers { [return: MarshalAs(UnmanagedType.Interface)] get; }
+        [System.Runtime.InteropServices.DispId(3)]
+        CrObjects CrObjects { [return: MarshalAs(UnmanagedType.Interface)] get; }
+        [System.Runtime.InteropServices.DispId(4)]
+        CrLayer ActiveLayer { [return: MarshalAs(UnmanagedType.Interface)] get; [param: MarshalAs(UnmanagedType.Interface)] set; }
+        [System.Runtime.InteropServices.DispId(10)]
+        void ClearAllFields();
+        [System.Runtime.InteropServices.DispId(11)]
+        int PrintOut();
+        [System.Runtime.InteropServices.DispId(12)]
+        void Close();
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("157A7961-2FA3-40B9-B712-6C0521A321B5")]
+    public interface CrPrinters
+    {
+        [System.Runtime.InteropServices.DispId(1)]
+        int Count { get; }
+    }
+
+    [System.Runtime.InteropServices.ComImport]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.Guid("15BFB79A-748E-41AA-9D0E-C9276A39A005")]
+    public interface CrDraw
+    {
+        [System.Runtime.InteropServices.DispId(1)]
+        CrPrinters CrPrinters { [return: MarshalAs(UnmanagedType.Interface)] get; }
+        [System.Runtime.InteropServices.DispId(2)]
+        int Unit { get; set; }
+        [System.Runtime.InteropServices.DispId(3)]
+        int Output { get; }
+        [System.Runtime.InteropServices.DispId(14)]
+        [return: MarshalAs(UnmanagedType.Interface)]
+        CrForm OpenForm([MarshalAs(UnmanagedType.BStr)] string FormFileName);
+        [System.Runtime.InteropServices.DispId(19)]
+        int StartPrinter([MarshalAs(UnmanagedType.BStr)] string PrinterName, [MarshalAs(UnmanagedType.BStr)] string DocumentName);
+        [System.Runtime.InteropServices.DispId(20)]
+        int EndPrinter();
+        [System.Runtime.InteropServices.DispId(23)]
+        int Initialize();
     }
 }

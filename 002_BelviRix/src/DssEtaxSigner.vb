@@ -105,7 +105,7 @@ Public Class DssEtaxSigner
             ' The previous signer is released before a new one is made, so choosing another
             ' certificate does not keep the old COM object until garbage collection.
             If Not m_ObjSigner Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_ObjSigner) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
                 m_ObjSigner = Nothing
             End If
             m_ObjSigner = New CLXTXSIGNERLib.CLCXtxSignerClass
@@ -131,7 +131,7 @@ Public Class DssEtaxSigner
 
             ' Same release-then-recreate step as GetCertFileInfo.
             If Not m_ObjSigner Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_ObjSigner) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
                 m_ObjSigner = Nothing
             End If
             m_ObjSigner = New CLXTXSIGNERLib.CLCXtxSignerClass
@@ -188,7 +188,7 @@ Public Class DssEtaxSigner
     Public Sub SignerDispose()
 
         ' Call this after the last SignToReport, because signing needs the signer object alive.
-        If Not m_ObjSigner Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
+        If Not m_ObjSigner Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(m_ObjSigner) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ObjSigner)
 
     End Sub
 

@@ -426,7 +426,7 @@ Public Class frmDssMain
         End If
 
         '証明書指定画面(証明書インストール)
-        Using cerShitei As New frmDssEtaxCertShitei With {.ProcessType = frmDssEtaxCertShitei.Mode.Cert}
+        Using cerShitei As New frmDssEtaxCertShitei With {.ProcessType = frmDssEtaxCertShitei.ProcessTypeCode.SignatureAttachment}
 
             cerShitei.CertFilePath = iniData.certFolder
             '証明書選択画面表示
@@ -489,7 +489,7 @@ Public Class frmDssMain
                             dr = menuMsgSelect.ShowDialog(Me)
                             If dr = System.Windows.Forms.DialogResult.OK Then
                                 If menuMsgSelect.SelectNumber = 1 Then
-                                    Using frmDssEtaxCertShitei As New frmDssEtaxCertShitei With {.ProcessType = frmDssEtaxCertShitei.Mode.Message}
+                                    Using frmDssEtaxCertShitei As New frmDssEtaxCertShitei With {.ProcessType = frmDssEtaxCertShitei.ProcessTypeCode.MessageBox}
                                         dr = frmDssEtaxCertShitei.ShowDialog(Me)
                                         If dr = System.Windows.Forms.DialogResult.Cancel Then
                                             Exit Sub

@@ -37,7 +37,7 @@ Public Class frmDssMessageBox
             ByVal lpFileName As String) As Integer
     End Function
 
-    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Auto)> _
+    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Unicode)> _
     Private Shared Function GetPrivateProfileSectionNames(ByVal lpszReturnBuffer As String, _
             ByVal nSize As Integer, _
             ByVal lpFileName As String) As Integer
@@ -612,7 +612,7 @@ Public Class frmDssMessageBox
     ''' </summary>
     Private Sub frmDssMessageBox_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
         If Not corForm Is Nothing Then
-            Marshal.ReleaseComObject(corForm)
+            If Marshal.IsComObject(corForm) Then Marshal.ReleaseComObject(corForm)
             corForm = Nothing
         End If
     End Sub
@@ -1288,11 +1288,11 @@ Public Class frmDssMessageBox
                 corDraw.EndPrinter()
             End If
             If corForm IsNot Nothing Then
-                Marshal.ReleaseComObject(corForm)
+                If Marshal.IsComObject(corForm) Then Marshal.ReleaseComObject(corForm)
                 corForm = Nothing
             End If
             If corDraw IsNot Nothing Then
-                Marshal.ReleaseComObject(corDraw)
+                If Marshal.IsComObject(corDraw) Then Marshal.ReleaseComObject(corDraw)
                 corDraw = Nothing
             End If
         End Try
