@@ -29,4 +29,16 @@ Public Class CommonUtil
         Return result.ToString
     End Function
 
+    ''' <summary>
+    ''' 既定のプログラムでファイルまたはアドレスを開く。Monoのシェル実行は既定のプログラムに渡らない
+    ''' ため、Windows以外ではxdg-openを起動し、パスの区切り\は/として渡す
+    ''' </summary>
+    Public Shared Sub OpenWithDefaultProgram(ByVal target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start(New ProcessStartInfo("xdg-open", """" & target.Replace("\", "/") & """") With {.UseShellExecute = False})
+        Else
+            Process.Start(target)
+        End If
+    End Sub
+
 End Class

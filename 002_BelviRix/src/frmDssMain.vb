@@ -192,7 +192,8 @@ Public Class frmDssMain
             Exit Sub
         End If
 
-        '初期位置をセット
+        '初期位置をセット（保存した位置が中央表示より優先される）
+        Me.StartPosition = FormStartPosition.Manual
         Me.Location = New Point(CInt(iniData.x), CInt(iniData.y))
 
         'イニシャライズファイルドロップが行われていれば
@@ -1548,7 +1549,7 @@ Public Class frmDssMain
             End If
 
             'オンラインヘルプファイルパスに飛ぶ（読込み元がURIでも解釈してくれた）
-            System.Diagnostics.Process.Start(helpPath)
+            CommonUtil.OpenWithDefaultProgram(helpPath)
             isFIleRead = True
 
             Return isFIleRead

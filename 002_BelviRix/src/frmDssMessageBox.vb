@@ -357,7 +357,7 @@ Public Class frmDssMessageBox
                 '戻り値を保存したファイルを、テンポラリに上書きコピー。
                 System.IO.File.Copy(strSaveFilePath, strCopy, True)
                 '標準で指定されているソフトで取得する。　　　'テンポラリ内に作成されたファイルを開く
-                System.Diagnostics.Process.Start(strCopy)
+                CommonUtil.OpenWithDefaultProgram(strCopy)
             Catch ex As Exception
                 Throw ex
             Finally
@@ -440,7 +440,7 @@ Public Class frmDssMessageBox
                 System.IO.File.Copy(strSaveFilePath, strCopy, True)
 
                 '取得
-                System.Diagnostics.Process.Start(strCopy)
+                CommonUtil.OpenWithDefaultProgram(strCopy)
             Catch ex As Exception
                 Throw ex
             Finally
