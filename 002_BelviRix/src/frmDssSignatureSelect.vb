@@ -7,7 +7,7 @@ Public Class frmDssSignatureSelect
         ' disabled and the taxpayer option is selected instead.
         If String.IsNullOrEmpty(data.ZeirishiID) Then
             Me.optZeirishi.Enabled = False
-            Me.optNozeisha.Select()
+            Me.optNozeisha.Checked = True
         Else
             Me.optZeirishi.Select()
         End If
