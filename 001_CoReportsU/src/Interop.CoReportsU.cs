@@ -242,10 +242,13 @@ namespace CoReportsU
         string Name { get; set; }
         [System.Runtime.InteropServices.DispId(7)]
         bool VisibleAtPrint { get; set; }
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(13)]
         void MoveTop();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(14)]
         void MoveBottom();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(15)]
         void ShiftPosition(int X, int Y, int Flags);
     }
@@ -286,15 +289,20 @@ namespace CoReportsU
         string Text { get; set; }
         [System.Runtime.InteropServices.DispId(10)]
         bool Visible { get; set; }
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(82)]
         void MoveTop();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(83)]
         void MoveBottom();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(85)]
         [return: MarshalAs(UnmanagedType.BStr)]
         string get_ListText(int Column, int Row);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(85)]
         void set_ListText(int Column, int Row, [MarshalAs(UnmanagedType.BStr)] string p2);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(89)]
         [return: MarshalAs(UnmanagedType.Interface)]
         CrListCell get_CrListCell(int Column, int Row);
@@ -340,10 +348,13 @@ namespace CoReportsU
     [System.Runtime.InteropServices.Guid("E9F294DF-5E24-4B10-80E7-58AED05F1400")]
     public interface ICrPdf417
     {
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(32)]
         void AddChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(33)]
         void RemoveChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(34)]
         void RemoveAllChild();
     }
@@ -361,10 +372,13 @@ namespace CoReportsU
     [System.Runtime.InteropServices.Guid("734DC78E-09AD-48BE-8147-31D59325A682")]
     public interface ICrQR
     {
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(18)]
         void AddChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(19)]
         void RemoveChild([MarshalAs(UnmanagedType.BStr)] string szChildName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(20)]
         void RemoveAllChild();
     }
@@ -388,10 +402,13 @@ namespace CoReportsU
         CrObjects CrObjects { [return: MarshalAs(UnmanagedType.Interface)] get; }
         [System.Runtime.InteropServices.DispId(4)]
         CrLayer ActiveLayer { [return: MarshalAs(UnmanagedType.Interface)] get; [param: MarshalAs(UnmanagedType.Interface)] set; }
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(10)]
         void ClearAllFields();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(11)]
         int PrintOut();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(12)]
         void Close();
     }
@@ -418,13 +435,17 @@ namespace CoReportsU
         int Unit { get; set; }
         [System.Runtime.InteropServices.DispId(3)]
         int Output { get; }
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(14)]
         [return: MarshalAs(UnmanagedType.Interface)]
         CrForm OpenForm([MarshalAs(UnmanagedType.BStr)] string FormFileName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(19)]
         int StartPrinter([MarshalAs(UnmanagedType.BStr)] string PrinterName, [MarshalAs(UnmanagedType.BStr)] string DocumentName);
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(20)]
         int EndPrinter();
+        [MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispId(23)]
         int Initialize();
     }
