@@ -943,6 +943,8 @@ Public Class frmDssMessageBox
                                 End If
                                 Exit Do
                             End If
+                            ' Lines that would fall below the last print row are not printed.
+                            If rowNo = CORMeisaiMaxRow Then Exit Do
                             rowNo += 1
                             listMsgData.AddItem(CORItemNameNaiyo & rowNo.ToString, lineText)
                             ' Only a key's first print row gets the caption. On wrapped rows the
@@ -1124,7 +1126,7 @@ Public Class frmDssMessageBox
                     If numLength = 0 Then
                         Return CInt(maxNum)
                     End If
-                    keyNum = Mid(line, Len(ArgKey) + 1, numLength)
+                    keyNum = StrConv(Mid(line, Len(ArgKey) + 1, numLength), VbStrConv.Narrow, 1041)
                     ' Only the first character of the number is checked, after full-width digits
                     ' are narrowed. Anything outside character codes 47 to 58 stops the scan.
                     If Asc(StrConv(keyNum, VbStrConv.Narrow, 1041)) < 47 Or Asc(StrConv(keyNum, VbStrConv.Narrow, 1041)) > 58 Then
