@@ -85,16 +85,18 @@ Public Class PrintTests
         End Using
     End Function
 
-    ''' <summary>The lines of the PDF's text with their spaces taken out; a form feed ends each page.</summary>
+    ''' <summary>The lines of the PDF's text with their spaces taken out, a form feed ending each page; the PDF is removed.</summary>
     Private Function Lines(ByVal pdf As String) As String()
         Dim pdfText As String = Run("pdftotext", "-layout -enc UTF-8 """ & pdf & """ -")
+        File.Delete(pdf)
         Return pdfText.Split(ControlChars.Lf).Select(Function(l) l.Replace(" ", "")).Where(Function(l) l <> "").ToArray()
     End Function
 
-    ''' <summary>Whether the PDF's page has ink within 0.8 mm of a point given in mm from its top left corner.</summary>
+    ''' <summary>Whether the PDF's page has ink within 0.8 mm of a point given in mm from its top left corner; the PDF is removed.</summary>
     Private Function Inked(ByVal pdf As String) As Func(Of Double, Double, Boolean)
         Dim image As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Run("pdftoppm", "-r 100 -gray -singlefile """ & pdf & """ " & image)
+        File.Delete(pdf)
         Dim data As Byte() = File.ReadAllBytes(image & ".pgm")
         File.Delete(image & ".pgm")
         Dim header As String() = Text.Encoding.ASCII.GetString(data, 0, 30).Split({ControlChars.Lf, " "c}, 4)
