@@ -18,3 +18,8 @@ fi
 if ! locale -a 2>/dev/null | grep -qi '^ja_JP\.sjis$'; then
   localedef -f SHIFT_JIS -i ja_JP ja_JP.SJIS || locale -a | grep -qi '^ja_JP\.sjis$'
 fi
+# cups-pdf makes its PDF with Ghostscript, whose pdfwrite merges fonts of one name; Mono's printing
+# names every font chunk alike. Each font keeps the unique name it is defined under, so all the
+# printed text reads back (pdftotext).
+sed -i '/^GSCall /d' /etc/cups/cups-pdf.conf
+echo 'GSCall %s -q -dCompatibilityLevel=%s -dNOPAUSE -dBATCH -dSAFER -sDEVICE=pdfwrite -sOutputFile="%s" -dAutoRotatePages=/PageByPage -dAutoFilterColorImages=false -dColorImageFilter=/FlateEncode -dPDFSETTINGS=/prepress -c "/definefont { dup /FontType get 42 eq { dup /FontName 3 index put } if //definefont } bind def" -f %s' >> /etc/cups/cups-pdf.conf
