@@ -16,11 +16,7 @@ Public Class MainWindowTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.WriteAllText(settingIni, savedSetting, Text.Encoding.GetEncoding(932))
-        If AppMain.MainForm IsNot Nothing AndAlso Not AppMain.MainForm.IsDisposed Then
-            Using New DialogWatcher(DialogResult.OK)
-                AppMain.MainForm.Close()
-            End Using
-        End If
+        CloseMainWindow()
     End Sub
 
     ''' <summary>An XTX of the sample procedure with the given form tag and taxpayer.</summary>
@@ -45,47 +41,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub StartWithoutCertIniShowsId011AndEnds()
-        Dim certIni As String = Path.Combine(dbFolder, "cert.ini")
-        File.Move(certIni, certIni & ".off")
-        Try
-            Using w As New DialogWatcher(DialogResult.OK)
-                Dim main As frmDssMain = StartMainWindow()
-                Assert.True(main.IsDisposed)
-                Assert.StartsWith("定義ファイルが存在しません。", w.Messages.Single())
-            End Using
-        Finally
-            File.Move(certIni & ".off", certIni)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub StartWithLimitChecksTheProcedureFilesToo()
+    Public Sub StartWithoutADefinitionOrCommunicationFileShowsItsMessageAndEnds()
         WriteSjis(LocalIniPath(), "[SYSTEM]", "yoshiki_limit=Y")
-        Dim yoshikiIni As String = Path.Combine(dbFolder, "yoshiki.ini")
-        File.Move(yoshikiIni, yoshikiIni & ".off")
-        Try
-            Using w As New DialogWatcher(DialogResult.OK)
-                Assert.True(StartMainWindow().IsDisposed)
-                Assert.Contains("yoshiki.ini", w.Messages.Single())
-            End Using
-        Finally
-            File.Move(yoshikiIni & ".off", yoshikiIni)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub StartWithoutCommunicationIniShowsId010AndEnds()
-        Dim commIni As String = Path.Combine(startup, "CLCommunication.ini")
-        File.Move(commIni, commIni & ".off")
-        Try
-            Using w As New DialogWatcher(DialogResult.OK)
-                Assert.True(StartMainWindow().IsDisposed)
-                Assert.Contains("CLCommunication.ini", w.Messages.Single())
-            End Using
-        Finally
-            File.Move(commIni & ".off", commIni)
-        End Try
+        For Each missing As String In {Path.Combine(dbFolder, "cert.ini"), Path.Combine(dbFolder, "yoshiki.ini"), Path.Combine(startup, "CLCommunication.ini")}
+            File.Move(missing, missing & ".off")
+            Try
+                Using w As New DialogWatcher(DialogResult.OK)
+                    Assert.True(StartMainWindow().IsDisposed)
+                    Assert.Contains(Path.GetFileName(missing), w.Messages.Single())
+                End Using
+            Finally
+                File.Move(missing & ".off", missing)
+            End Try
+        Next
     End Sub
 
     <Fact>

@@ -17,11 +17,7 @@ Public Class SignerTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If File.Exists(card) Then File.Delete(card)
-        If AppMain.MainForm IsNot Nothing AndAlso Not AppMain.MainForm.IsDisposed Then
-            Using New DialogWatcher(DialogResult.OK)
-                AppMain.MainForm.Close()
-            End Using
-        End If
+        CloseMainWindow()
     End Sub
 
     ''' <summary>A key and self-signed certificate, as a PKCS#12 file with a password and one without.</summary>

@@ -68,11 +68,7 @@ Public Module TestFolders
         File.WriteAllText(filePath, String.Join(vbCrLf, lines) & vbCrLf, Text.Encoding.GetEncoding(932))
     End Sub
 
-    ''' <summary>
-    ''' Runs the main window as Sub Main does, with the given start argument, until the test's
-    ''' action is done; the window is then closed without the exit confirmation's side effects
-    ''' unless the action closed it itself.
-    ''' </summary>
+    ''' <summary>Shows the main window as Sub Main does, with the given start argument.</summary>
     Public Function StartMainWindow(Optional ByVal argument As String = "") As frmDssMain
         AppMain.MainForm = New frmDssMain
         AppMain.MainForm.dropCertFile = argument
@@ -80,6 +76,15 @@ Public Module TestFolders
         Application.DoEvents()
         Return AppMain.MainForm
     End Function
+
+    ''' <summary>Closes the main window a test left open, answering its exit confirmation.</summary>
+    Public Sub CloseMainWindow()
+        If AppMain.MainForm IsNot Nothing AndAlso Not AppMain.MainForm.IsDisposed Then
+            Using New DialogWatcher(DialogResult.OK)
+                AppMain.MainForm.Close()
+            End Using
+        End If
+    End Sub
 
 End Module
 
