@@ -703,7 +703,7 @@ Public Class frmDssMessageBox
     Private Sub SetEtaxResBoxList()
         Try
             dgvMessageList.Rows.Clear()
-            Dim files As String() = System.IO.Directory.GetFiles(resBoxFolderPath, "*.txt")
+            Dim files As String() = System.IO.Directory.GetFiles(resBoxFolderPath, "*.TXT")
             If files Is Nothing Then
                 Return
             End If
