@@ -223,7 +223,7 @@ Namespace CLCOMMUNICATIONLib
 
             Dim stamp As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
             Dim procName As String = If(system.Root.Elements("procedure").FirstOrDefault(Function(p) p.@id = proc.Name)?.@name, proc.Name)
-            Dim name As String = If(ids(2), acc.@name)
+            Dim name As String = If(String.IsNullOrEmpty(ids(2)), acc.@name, ids(2))
             Dim items As String(,) = {{"利用者識別番号", m_UserId}, {"氏名又は名称", name}, {"受付番号", receipt}, {"受付日時", stamp}, {"手続き名", procName}, {"送信データ", Path.GetFileName(xtx)}}
             Dim mail As New XElement("mail", New XAttribute("no", mailNo), New XAttribute("stored", stamp), New XAttribute("accepted", stamp),
                 New XAttribute("receipt", receipt), New XAttribute("result", "受付完了"), New XAttribute("procedure", procName), New XAttribute("taxpayer", name),
