@@ -28,11 +28,7 @@ Public Class EtaxCommunicationTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If File.Exists(card) Then File.Delete(card)
-        If AppMain.MainForm IsNot Nothing AndAlso Not AppMain.MainForm.IsDisposed Then
-            Using New DialogWatcher(DialogResult.OK)
-                AppMain.MainForm.Close()
-            End Using
-        End If
+        CloseMainWindow()
     End Sub
 
     Private Function Box(ByVal id As String) As String
@@ -157,6 +153,7 @@ Public Class EtaxCommunicationTests
 
     <Fact>
     Public Sub DownloadButtonsSaveAndOpenTheNoticeAndTheCertificateData()
+        DefaultProgram.Install()
         Dim saveAs As String = Path.Combine(work, "証明書.xml")
         Dim enabled As New List(Of Boolean)
         OpenMessages(Taxpayer, "zeimu2300", Sub(f)

@@ -126,7 +126,7 @@ Public Class PrintTests
 
     <Fact>
     Public Sub PrintingTheReceiptShowsItsNumberedSubtitles()
-        WriteSjis(Path.Combine(resBox, "20261215000001.txt"), "[即時通知]", "タイトル=受付結果", "サブタイトル１=送信されたデータを受け付けました。",
+        WriteSjis(Path.Combine(resBox, "20261215000001.TXT"), "[即時通知]", "タイトル=受付結果", "サブタイトル１=送信されたデータを受け付けました。",
                   "サブタイトル２=なお、後日エラーが判明した場合は別途お知らせします。", "サブタイトル３=", "項目見出し_0=受付番号", "項目内容_0=20261215000001")
         OpenWindow(frmDssMessageBox.MSG_MODE.SOKUJI)
 
