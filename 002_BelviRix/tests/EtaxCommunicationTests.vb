@@ -170,21 +170,8 @@ Public Class EtaxCommunicationTests
         Assert.Equal({True, False, False, True}, enabled)
         Assert.Contains("<TSUCHISHO>", File.ReadAllText(Path.Combine(Box(Taxpayer), "T_00000003.XML")))
         Assert.Contains("<SHOMEISHO>", File.ReadAllText(saveAs))
-        Dim opened As String() = DefaultProgram.Opened()
-        Assert.Contains(opened, Function(o) o.EndsWith("T_00000003.XML"))
-        Assert.Contains(opened, Function(o) o.EndsWith("K_00000004.XML"))
-    End Sub
-
-    ''' <summary>Types the file name into the save dialog and presses its accept button.</summary>
-    Private Shared Sub ChooseFile(ByVal dialog As Form, ByVal filePath As String)
-        Dim controls As New List(Of Control)
-        Dim add As Action(Of Control) = Sub(c)
-                                            controls.Add(c)
-                                            For Each child As Control In c.Controls : add(child) : Next
-                                        End Sub
-        add(dialog)
-        controls.OfType(Of ComboBox).First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
-        controls.OfType(Of Button).First(Function(b) b.Visible AndAlso b.Enabled AndAlso dialog.AcceptButton Is b).PerformClick()
+        Assert.True(DefaultProgram.WasOpened("T_00000003.XML"))
+        Assert.True(DefaultProgram.WasOpened("K_00000004.XML"))
     End Sub
 
     <Fact>

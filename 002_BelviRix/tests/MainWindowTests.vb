@@ -90,21 +90,26 @@ Public Class MainWindowTests
         Assert.Equal("2300000000000001", main.txtUserIDNumber.Text)
     End Sub
 
-    ''' <summary>Types the file name into the open dialog and presses its open button.</summary>
-    Private Shared Sub ChooseFile(ByVal dialog As Form, ByVal filePath As String)
-        Dim controls As List(Of Control) = AllControls(dialog)
-        controls.OfType(Of ComboBox).First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
-        controls.OfType(Of Button).First(Function(b) b.Visible AndAlso b.Enabled AndAlso dialog.AcceptButton Is b).PerformClick()
-    End Sub
+    <Fact>
+    Public Sub OpeningAnotherFileWhileASignedOneIsUnsentAsksFirst()
+        Dim signed As String = WriteXtx("signed.xtx")
+        Dim main As frmDssMain = StartMainWindow(signed)
+        main.certData.IsEditingFile = True
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {WriteXtx("other.xtx")})
+        Dim drop As Reflection.MethodInfo = GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
-    Private Shared Function AllControls(ByVal parent As Control) As List(Of Control)
-        Dim list As New List(Of Control)
-        For Each c As Control In parent.Controls
-            list.Add(c)
-            list.AddRange(AllControls(c))
-        Next
-        Return list
-    End Function
+        Using w As New DialogWatcher(DialogResult.Cancel)
+            drop.Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+            Assert.StartsWith("署名添付をした未送信のファイルがあります。", w.Messages.Single())
+        End Using
+        Assert.Equal(signed, main.txtDataFile.Text)
+
+        Using New DialogWatcher(DialogResult.OK)
+            drop.Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        End Using
+        Assert.Equal(Path.Combine(work, "other.xtx"), main.txtDataFile.Text)
+        Assert.False(main.certData.IsEditingFile)
+    End Sub
 
     <Fact>
     Public Sub RejectedFilesShowTheirMessages()
@@ -131,7 +136,7 @@ Public Class MainWindowTests
         WriteSjis(settingIni, "[DEBUG]", "log=", "[HELP]", "main=https://help.example/belvirix")
         DefaultProgram.Install()
         StartMainWindow().btnHelp.PerformClick()
-        Assert.Contains("https://help.example/belvirix", DefaultProgram.Opened())
+        Assert.True(DefaultProgram.WasOpened("https://help.example/belvirix"))
     End Sub
 
     <Fact>

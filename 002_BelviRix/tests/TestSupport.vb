@@ -86,6 +86,22 @@ Public Module TestFolders
         End If
     End Sub
 
+    ''' <summary>Types the file name into the open or save dialog and presses its open button.</summary>
+    Public Sub ChooseFile(ByVal dialog As Form, ByVal filePath As String)
+        Dim controls As List(Of Control) = AllControls(dialog)
+        controls.OfType(Of ComboBox).First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
+        controls.OfType(Of Button).First(Function(b) b.Visible AndAlso b.Enabled AndAlso dialog.AcceptButton Is b).PerformClick()
+    End Sub
+
+    Private Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim list As New List(Of Control)
+        For Each c As Control In parent.Controls
+            list.Add(c)
+            list.AddRange(AllControls(c))
+        Next
+        Return list
+    End Function
+
 End Module
 
 ''' <summary>
@@ -111,13 +127,13 @@ Public Module DefaultProgram
         Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
     End Sub
 
-    ''' <summary>What the default program has been asked to open so far, waiting briefly for it.</summary>
-    Public Function Opened() As String()
+    ''' <summary>Whether the default program was asked to open something ending so, waiting briefly for it.</summary>
+    Public Function WasOpened(ByVal ending As String) As Boolean
         For i As Integer = 1 To 50
-            If File.Exists(record) Then Return File.ReadAllLines(record)
+            If File.Exists(record) AndAlso File.ReadAllLines(record).Any(Function(o) o.EndsWith(ending)) Then Return True
             Threading.Thread.Sleep(100)
         Next
-        Return New String() {}
+        Return False
     End Function
 
 End Module
