@@ -79,12 +79,17 @@ Public Class MainWindowTests
         Assert.Equal("国税　太郎", main.lblNozeisha2.Text)
     End Sub
 
+    ''' <summary>Drops the file on the window as the desktop does.</summary>
+    Private Shared Sub DropOn(ByVal main As frmDssMain, ByVal filePath As String)
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {filePath})
+        GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+    End Sub
+
     <Fact>
     Public Sub DroppedXtxIsOpened()
         Dim xtx As String = WriteXtx("drop.xtx")
         Dim main As frmDssMain = StartMainWindow()
-        Dim data As New DataObject(DataFormats.FileDrop, New String() {xtx})
-        GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        DropOn(main, xtx)
 
         Assert.Equal(xtx, main.txtDataFile.Text)
         Assert.Equal("2300000000000001", main.txtUserIDNumber.Text)
@@ -95,19 +100,18 @@ Public Class MainWindowTests
         Dim signed As String = WriteXtx("signed.xtx")
         Dim main As frmDssMain = StartMainWindow(signed)
         main.certData.IsEditingFile = True
-        Dim data As New DataObject(DataFormats.FileDrop, New String() {WriteXtx("other.xtx")})
-        Dim drop As Reflection.MethodInfo = GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim other As String = WriteXtx("other.xtx")
 
         Using w As New DialogWatcher(DialogResult.Cancel)
-            drop.Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+            DropOn(main, other)
             Assert.StartsWith("署名添付をした未送信のファイルがあります。", w.Messages.Single())
         End Using
         Assert.Equal(signed, main.txtDataFile.Text)
 
         Using New DialogWatcher(DialogResult.OK)
-            drop.Invoke(main, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+            DropOn(main, other)
         End Using
-        Assert.Equal(Path.Combine(work, "other.xtx"), main.txtDataFile.Text)
+        Assert.Equal(other, main.txtDataFile.Text)
         Assert.False(main.certData.IsEditingFile)
     End Sub
 
