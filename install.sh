@@ -3,7 +3,7 @@
 # Shift-JIS Japanese locale. Safe to run again.
 set -euo pipefail
 packages=(mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-i18n-cjk4.0-cil
-  libmono-system-security4.0-cil libmono-system-xml-linq4.0-cil locales xvfb xauth
+  libmono-system-security4.0-cil libmono-system-xml-linq4.0-cil locales xvfb xauth x11-utils
   fonts-ipafont-gothic xdg-utils cups printer-driver-cups-pdf poppler-utils openssl gcc)
 missing=()
 for p in "${packages[@]}"; do

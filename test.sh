@@ -14,7 +14,7 @@ mkdir -p "$SystemDrive" "$XDG_CONFIG_HOME"
 cd "$here/out/test/bin"
 status=0
 timeout 1800 mono xunit.console.exe BelviRix.Tests.dll -noappdomain -xml "$work/results.xml" "$@" || status=$?
-python3 - "$work/results.xml" <<'PY'
+[ -f "$work/results.xml" ] && python3 - "$work/results.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
 a = ET.parse(sys.argv[1]).getroot().find('assembly')
 print(f"{a.get('passed')} passed, {a.get('failed')} failed, {a.get('skipped')} skipped")
