@@ -268,6 +268,7 @@ Partial Class frmDssMessageBox
         '
         'stbLoginInfo
         '
+        Me.stbLoginInfo.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tslLoginInfo})
         Me.stbLoginInfo.Location = New System.Drawing.Point(0, 546)
         Me.stbLoginInfo.Name = "stbLoginInfo"
         Me.stbLoginInfo.Size = New System.Drawing.Size(814, 22)

@@ -177,14 +177,18 @@ Public Class EtaxCommunicationTests
     <Fact>
     Public Sub LogoutButtonEndsTheSessionAndDisablesTheButtons()
         Dim states As Boolean() = Nothing
+        Dim statusTexts As New List(Of String)
         Dim w As DialogWatcher = OpenMessages(Taxpayer, "zeimu2300", Sub(f)
                                                                          Dim box As frmDssMessageBox = CType(f, frmDssMessageBox)
+                                                                         statusTexts.Add(box.stbLoginInfo.Items.OfType(Of ToolStripStatusLabel)().FirstOrDefault()?.Text)
                                                                          box.btnLogout.PerformClick()
                                                                          states = {box.btnLogout.Enabled, box.btnSaiJusin.Enabled, box.btnTsuchisho.Enabled, box.btnShinSeisyo.Enabled}
+                                                                         statusTexts.Add(box.stbLoginInfo.Items.OfType(Of ToolStripStatusLabel)().FirstOrDefault()?.Text)
                                                                          f.Close()
                                                                      End Sub)
         Assert.Contains("国税庁受付システムからログアウトします。よろしいですか？", w.Messages)
         Assert.Equal({False, False, False, False}, states)
+        Assert.Equal({"ログイン中：" & Taxpayer, ""}, statusTexts)
         Assert.False(AppMain.MainForm.loginData.EtaxCmmInstance.IsLogin)
         Assert.Null(AppMain.MainForm.loginData.EtaxCmmInstance.CLCComm)
     End Sub
