@@ -386,7 +386,7 @@ Public Class DssEtaxCommunication
             ' ログインエラー
             Me.ErrCode = constServerErr
             Me.ErrMessage = "通信エラーが発生しました。"
-            Logger.PutLog("通信エラー：[" & e.Message & "][" & e.InnerException.Message & "]")
+            Logger.PutLog("通信エラー：[" & e.Message & "][" & e.InnerException?.Message & "]")
             Return False
         End Try
     End Function
@@ -424,12 +424,11 @@ Public Class DssEtaxCommunication
 
             Call SetServerErrInfo()
             If Me.ErrCode = constServerErr Then
-                ' Only a server error that landed on 190 ends the login here. Server errors on
-                ' other screens fall through to the Select blocks below, with IsLogin set to True.
+                ' Any server error ends the login here; a 190 notice is acknowledged first.
                 If Me.ScreenID = ConstScreenID190 Then
                     Call CommonMsgProc()
-                    Return False
                 End If
+                Return False
             End If
 
             ' IsLogin is set before the screen checks. The 180 and 190 branches below clear it
@@ -516,7 +515,7 @@ Public Class DssEtaxCommunication
             Me.IsLogin = False
             Me.ErrCode = constServerErr
             Me.ErrMessage = "通信エラーが発生しました。"
-            Logger.PutLog("通信エラー：[" & e.Message & "][" & e.InnerException.Message & "]")
+            Logger.PutLog("通信エラー：[" & e.Message & "][" & e.InnerException?.Message & "]")
             Return False
         End Try
 
@@ -829,14 +828,12 @@ Public Class DssEtaxCommunication
             Me.m_CLCRequest250.SetParameter("sNziKnShmNm", nozeiName)
             Call SendRequest()
 
-            ' A server error on a screen other than 190 does not return here. The Select below
-            ' then runs with ErrCode still constServerErr.
             Call SetServerErrInfo()
             If Me.ErrCode = constServerErr Then
                 If Me.ScreenID = ConstScreenID190 Then
                     Me.ErrMessage = "納税用確認番号登録・変更中にタイムアウトしました。再度、実行してください。"
-                    Return False
                 End If
+                Return False
             End If
         Catch e As Exception
             ' エラー
@@ -1257,8 +1254,7 @@ Public Class DssEtaxCommunication
 
         If Me.DemoFlg Then
 
-            ' Any failure in the demo copy is swallowed, and execution continues into the network
-            ' steps below although DemoFlg is set.
+            ' A failure in the demo copy is reported like a failed send; nothing goes to the network.
             Try
                 '　送信済みののログファイル名部分の設定
                 Dim strDateTime As String
@@ -1286,6 +1282,7 @@ Public Class DssEtaxCommunication
                 Me.ErrMessage = ""
                 Return True
             Catch ex As Exception
+                Throw New DssEtaxCommunicationException("申告等データ送信中にエラーが発生しました。", ex)
             End Try
         End If
 
@@ -1309,8 +1306,8 @@ Public Class DssEtaxCommunication
                     End If
                 End If
 
-                ' When the notice leads back to 020, the file is not sent. The pending titles
-                ' return False; any other title returns True.
+                ' When the notice leads back to 020, the file is not sent, and False is returned
+                ' with the notice in ErrMessage.
                 If Me.ScreenID = ConstScreenID190 Then
                     Call CommonMsgProc()
                     If Me.ScreenID = ConstScreenID020 Then
@@ -1322,6 +1319,10 @@ Public Class DssEtaxCommunication
                             Case "事前登録可能期間切れ"
                                 Me.ErrCode = constSetErr
                                 Me.ErrMessage = "電子証明書の事前登録可能期間をすぎています。"
+                                bln = False
+                            Case Else
+                                Me.ErrCode = constSetErr
+                                Me.ErrMessage = m_scr190Title & vbCrLf & m_scr190SubTitle
                                 bln = False
                         End Select
 
@@ -1436,8 +1437,8 @@ Public Class DssEtaxCommunication
 
                 If Me.ScreenID = ConstScreenID190 Then
                     Call CommonMsgProc()
-                    ' When the notice leads back to 020, no list is read. The result is True
-                    ' unless one of the titles below matched.
+                    ' When the notice leads back to 020, no list is read, and False is returned
+                    ' with the notice in ErrMessage.
                     If Me.ScreenID = ConstScreenID020 Then
                         Select Case m_scr190Title
                             Case "確認中", "更新中", "初期登録エラー", "更新エラー"
@@ -1447,6 +1448,10 @@ Public Class DssEtaxCommunication
                             Case "事前登録可能期間切れ"
                                 Me.ErrCode = constSetErr
                                 Me.ErrMessage = "電子証明書の事前登録可能期間をすぎています。"
+                                bln = False
+                            Case Else
+                                Me.ErrCode = constSetErr
+                                Me.ErrMessage = m_scr190Title & vbCrLf & m_scr190SubTitle
                                 bln = False
                         End Select
                         GetMsgList = bln
@@ -1536,6 +1541,8 @@ Public Class DssEtaxCommunication
 
             Return True
         Catch
+            Me.ErrCode = constServerErr
+            Me.ErrMessage = "ＸＭＬファイルのダウンロード中にエラーが発生しました。"
             Return False
         End Try
 
@@ -1934,6 +1941,10 @@ Public Class DssEtaxCommunication
                                 Me.ErrCode = constSetErr
                                 Me.ErrMessage = "電子証明書の事前登録可能期間をすぎています。"
                                 bln = False
+                            Case Else
+                                Me.ErrCode = constSetErr
+                                Me.ErrMessage = m_scr190Title & vbCrLf & m_scr190SubTitle
+                                bln = False
                         End Select
 
                         Return bln
@@ -2108,24 +2119,24 @@ Public Class DssEtaxCommunication
 
             ' Append is False, so earlier content is replaced. The text is written in Shift-JIS,
             ' in INI layout: section [即時通知], then key=value lines.
-            Dim sr As New System.IO.StreamWriter(VarFileName, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            Using sr As New System.IO.StreamWriter(VarFileName, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-            sr.WriteLine("[即時通知]")
-            sr.WriteLine("タイトル=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_TITLE)))
-            sr.WriteLine("サブタイトル１=" & Trim(m_Res.GetValue("サブタイトル１")))
-            sr.WriteLine("サブタイトル２=" & Trim(m_Res.GetValue("サブタイトル２")))
-            sr.WriteLine("サブタイトル３=" & Trim(m_Res.GetValue("サブタイトル３")))
+                sr.WriteLine("[即時通知]")
+                sr.WriteLine("タイトル=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_TITLE)))
+                sr.WriteLine("サブタイトル１=" & Trim(m_Res.GetValue("サブタイトル１")))
+                sr.WriteLine("サブタイトル２=" & Trim(m_Res.GetValue("サブタイトル２")))
+                sr.WriteLine("サブタイトル３=" & Trim(m_Res.GetValue("サブタイトル３")))
 
-            For i = 0 To VarCount - 1
-                ' Keys are numbered from 0. With five items they run from 項目見出し_0 to 項目見出し_4.
-                sr.WriteLine("項目見出し_" & Trim(CStr(i)) & "=" & Trim(Koume(i)))
-                sr.WriteLine("項目内容_" & Trim(CStr(i)) & "=" & Trim(Value(i)))
-            Next
+                For i = 0 To VarCount - 1
+                    ' Keys are numbered from 0. With five items they run from 項目見出し_0 to 項目見出し_4.
+                    sr.WriteLine("項目見出し_" & Trim(CStr(i)) & "=" & Trim(Koume(i)))
+                    sr.WriteLine("項目内容_" & Trim(CStr(i)) & "=" & Trim(Value(i)))
+                Next
 
-            sr.WriteLine("ステータス=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_STATUS)))
-            sr.WriteLine("納税者番号=" & KomonsakiNo)
-            ' 書き込むファイルが既に存在している場合は、上書きする
-            sr.Close()
+                sr.WriteLine("ステータス=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_STATUS)))
+                sr.WriteLine("納税者番号=" & KomonsakiNo)
+                ' 書き込むファイルが既に存在している場合は、上書きする
+            End Using
 
             '内部リストに送信前でファイル名をセットしておく
             ReDim Preserve m_ImmediateFiles(m_ImmediateFiles.Length)

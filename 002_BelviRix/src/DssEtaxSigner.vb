@@ -62,33 +62,34 @@ Public Class DssEtaxSigner
         If Not File.Exists(CspInfoFile) Then Return Nothing
 
         'CspInfo.iniファイルを開く
-        Dim oSR As System.IO.StreamReader
         ' Returns Nothing, not an empty array, when the file is absent, so callers must test for
         ' Nothing.
         Dim sData As String
+        ' The list is read anew on each call.
+        m_CertTypeList = New CertTypeInfo(-1) {}
         ' Code page 932 is Shift_JIS, so the file must be saved in that encoding or Japanese names
         ' come out garbled.
-        oSR = New System.IO.StreamReader(CspInfoFile, System.Text.Encoding.GetEncoding(932))
-        Do
-            sData = oSR.ReadLine
-            If sData Is Nothing Then Exit Do
-            ' Blank or whitespace-only lines are skipped.
-            If Trim(sData) = "" Then Continue Do
-            ' Plain comma split with no quoting; fields are not trimmed, so spaces around a comma
-            ' stay in the values.
-            Dim sElement As String() = Split(sData, ",")
-            ' A line with fewer than two fields is dropped; fields after the second are ignored.
-            If sElement.Length >= 2 Then
-                'データを一件取得
-                ReDim Preserve m_CertTypeList(m_CertTypeList.Length)
-                ' The ReDim above grows the array by one, e.g. length 2 becomes 3, and this writes
-                ' the new last slot.
-                m_CertTypeList(m_CertTypeList.Length - 1).TypeName = sElement(0)
-                m_CertTypeList(m_CertTypeList.Length - 1).TypeSetInfo = sElement(1)
-            End If
-        Loop
-        ' Returns the field itself. Each call appends to the entries from earlier calls on this
-        ' instance, and the caller shares that array.
+        Using oSR As New System.IO.StreamReader(CspInfoFile, System.Text.Encoding.GetEncoding(932))
+            Do
+                sData = oSR.ReadLine
+                If sData Is Nothing Then Exit Do
+                ' Blank or whitespace-only lines are skipped.
+                If Trim(sData) = "" Then Continue Do
+                ' Plain comma split with no quoting; fields are not trimmed, so spaces around a comma
+                ' stay in the values.
+                Dim sElement As String() = Split(sData, ",")
+                ' A line with fewer than two fields is dropped; fields after the second are ignored.
+                If sElement.Length >= 2 Then
+                    'データを一件取得
+                    ReDim Preserve m_CertTypeList(m_CertTypeList.Length)
+                    ' The ReDim above grows the array by one, e.g. length 2 becomes 3, and this writes
+                    ' the new last slot.
+                    m_CertTypeList(m_CertTypeList.Length - 1).TypeName = sElement(0)
+                    m_CertTypeList(m_CertTypeList.Length - 1).TypeSetInfo = sElement(1)
+                End If
+            Loop
+        End Using
+        ' Returns the field itself, so the caller shares that array.
         Return m_CertTypeList
     End Function
 

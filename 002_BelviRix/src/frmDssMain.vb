@@ -337,7 +337,7 @@ Public Class frmDssMain
                 e.Cancel = True
             End If
 
-            Logger.PutLog("ツール終了")
+            If Not e.Cancel Then Logger.PutLog("ツール終了")
 
         End If
 
@@ -697,7 +697,7 @@ Public Class frmDssMain
             Return True
         Catch ex As Exception
             Dim oDialog As New DssMessageDialog
-            oDialog.ShowMessage("ID_010", ex.Message & vbCrLf & "(" & ex.InnerException.Message & ")", "", "", "")
+            oDialog.ShowMessage("ID_010", ex.Message & vbCrLf & "(" & ex.InnerException?.Message & ")", "", "", "")
             Return False
         End Try
     End Function
@@ -886,8 +886,9 @@ Public Class frmDssMain
         certData.SigunatureNum = GetEtaxSignatureCount(FileName)
 
         ' Setting the path raises txtDataFile_TextChanged, which reads the IDs stored by
-        ' CheckUserID, so this must follow that check. Assigning the same path again raises no
-        ' TextChanged event.
+        ' CheckUserID, so this must follow that check. The same path again raises no TextChanged
+        ' event, so the handler is called for it.
+        If txtDataFile.Text = FileName Then txtDataFile_TextChanged(txtDataFile, EventArgs.Empty)
         txtDataFile.Text = FileName
 
         '編集用フォルダコピー

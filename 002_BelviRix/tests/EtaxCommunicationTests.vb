@@ -306,6 +306,9 @@ Public Class EtaxCommunicationTests
         Assert.True(again.SetMainMenu(Taxpayer))
         Assert.False(again.Login(Taxpayer, "zeimu2300"))
         Assert.True(again.Login(Taxpayer, "kokuzei2024"))
+        ' Logout releases the communication object: a login without SetMainMenu fails without throwing.
+        again.Logout()
+        Assert.False(again.Login(Taxpayer, "kokuzei2024"))
     End Sub
 
     <Fact>
@@ -316,6 +319,11 @@ Public Class EtaxCommunicationTests
         Assert.True(etax.SetNozeiKakuninInfoAfterProc())
         Assert.True(etax.SetNozeiKakuninInfo("123456", "ｺｸｾﾞｲ ﾀﾛｳ"), etax.ErrMessage)
         Assert.Contains("paymentNo=""123456""", File.ReadAllText(Path.Combine(data, Taxpayer, "account.xml")))
+        ' A session the reception system has ended answers with its login screen: nothing is registered.
+        etax.CLCComm.CreateRequest("XU00S020", Nothing)
+        etax.CLCComm.Send()
+        Assert.False(etax.SetNozeiKakuninInfo("654321", "ｺｸｾﾞｲ ﾀﾛｳ"))
+        Assert.StartsWith("ログアウトしました。", etax.ErrMessage)
     End Sub
 
     <Fact>

@@ -94,7 +94,8 @@ Public Class SignerTests
 
     <Fact>
     Public Sub SignsTheWorkingCopyWithACertificateFile()
-        Dim main As frmDssMain = StartMainWindow(WriteXtx())
+        Dim xtx As String = WriteXtx()
+        Dim main As frmDssMain = StartMainWindow(xtx)
         Using w As New DialogWatcher(DialogResult.OK, Answering())
             main.btnSignature.PerformClick()
             Assert.Equal({"申請ファイルに電子署名を添付しました。"}, w.Messages)
@@ -107,6 +108,13 @@ Public Class SignerTests
         Assert.Contains(Date.Today.AddDays(30).ToShortDateString() & " ", labels(2))
         Assert.Equal("1", main.lblSignature2.Text)
         Assert.Equal({"2300000000000001"}, VerifiedSigners(main.certData.XTXFilePath))
+
+        ' The unsigned original opened again by 参照 replaces the working copy, and the window says so.
+        Using New DialogWatcher(DialogResult.OK, Sub(f) ChooseFile(f, xtx))
+            main.btnReference.PerformClick()
+        End Using
+        Assert.Equal("0", main.lblSignature2.Text)
+        Assert.False(main.btnSend.Enabled)
     End Sub
 
     <Fact>
