@@ -2444,11 +2444,11 @@ Public Class DssEtaxCommunication
                     ' The flag defaults to "1" when it is empty or missing, so details are fetched
                     ' unless the server sends another value. A missing field also marks
                     ' m_EtsuranKahiTaioModule False.
-                    Dim browsabilityFlag As String = "1"
+                    Dim browsabilityFlag As String = ETSURANKAHI_PERMITTING
                     Try
                         browsabilityFlag = oMsg.GetValue(ETAX_PRM_NAME_LST_BROWSABILITY_FLAG, i).Trim
                         If String.IsNullOrEmpty(browsabilityFlag) Then
-                            browsabilityFlag = "1"
+                            browsabilityFlag = ETSURANKAHI_PERMITTING
                         End If
                     Catch ex As Exception
                         ' 対応前は閲覧停止機能が無いので必ず閲覧可

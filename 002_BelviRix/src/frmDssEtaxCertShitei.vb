@@ -38,13 +38,13 @@ Public Class frmDssEtaxCertShitei
             If Not cspList Is Nothing Then
                 Select Case ProcessType
                     '署名付与の処理種別の場合
-                    Case 0
+                    Case ProcessTypeCode.SignatureAttachment
                         ' Filtering must finish before the combo is filled: signing drops the JPKI
                         ' authentication provider, and the message box (case 1) drops the JPKI
                         ' signing provider.
                         cspList = cspList.Where(Function(csp) (csp.TypeSetInfo <> "JPKI Crypto Service Provider for Auth")).ToArray()
                         '送信メッセージボックスの処理種別の場合
-                    Case 1
+                    Case ProcessTypeCode.MessageBox
                         cspList = cspList.Where(Function(csp) (csp.TypeSetInfo <> "JPKI Crypto Service Provider for Sign")).ToArray()
 
                     Case Else
@@ -87,7 +87,7 @@ Public Class frmDssEtaxCertShitei
     End Sub
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Select Case ProcessType
-            Case 0
+            Case ProcessTypeCode.SignatureAttachment
                 If GetCertData() = True Then
                     Using dlg As New frmDssEtaxCertKakunin
                         '署名付き添付文書を利用する画面で証明書選択してきた時の呼び出し
@@ -119,7 +119,7 @@ Public Class frmDssEtaxCertShitei
                     ' read the user can correct the input and press OK again.
                     GoTo InErr
                 End If
-            Case 1
+            Case ProcessTypeCode.MessageBox
                 '送信メッセージボックスからの呼びだしだった場合入力された情報の妥当性チェックを行う。
                 Dim cersvce As String = ""
                 ' For file reference cersvce stays empty and the file name and password carry the

@@ -53,7 +53,7 @@ Public Class frmDssEtaxLogin
                 Me.DialogResult = DialogResult.OK
                 ' Login has already succeeded and OK is set; a nonempty message with code 8 is
                 ' shown as a notice without changing the result.
-                If (etaxCom.ErrCode = 8) AndAlso (Not String.IsNullOrEmpty(etaxCom.ErrMessage)) Then
+                If (etaxCom.ErrCode = DssEtaxCommunication.constSetErr) AndAlso (Not String.IsNullOrEmpty(etaxCom.ErrMessage)) Then
                     MessageMng = New DssMessageDialog
                     MessageMng.ShowMessage("ID_010", etaxCom.ErrMessage, "", "", "")
                 End If

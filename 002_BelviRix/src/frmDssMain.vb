@@ -313,9 +313,9 @@ Public Class frmDssMain
                 WriteSettingInfo(iniData.filePath, XtxfolderKey, iniData.xtxFolder)
                 WriteSettingInfo(iniData.filePath, CertfolderKey, iniData.certFolder)
                 'ウィンドウ位置情報をiniファイルに書き込む
-                WriteSettingInfo(iniData.filePath, "x", Me.Location.X.ToString)
-                ' "x" and "y" match XKey and YKey, and they are written to the SYSTEM section.
-                WriteSettingInfo(iniData.filePath, "y", Me.Location.Y.ToString)
+                WriteSettingInfo(iniData.filePath, XKey, Me.Location.X.ToString)
+                ' Both keys are written to the SYSTEM section.
+                WriteSettingInfo(iniData.filePath, YKey, Me.Location.Y.ToString)
 
                 Try
 
@@ -485,11 +485,11 @@ Public Class frmDssMain
             If loginData.UserIDNumber.StartsWith("1") OrElse etaxCom.IsZeirishiLogin Then
 
                 If etaxCom.IsLogin Then
-                    If etaxCom.IsMessageBoxCertAri = 0 Then
+                    If etaxCom.IsMessageBoxCertAri = DssEtaxCommunication.MsgboxCert.NotCert Then
                         Using menuMsgSelect As New frmDssMenuEtaxMsgSelect
                             dr = menuMsgSelect.ShowDialog(Me)
                             If dr = System.Windows.Forms.DialogResult.OK Then
-                                If menuMsgSelect.SelectNumber = 1 Then
+                                If menuMsgSelect.SelectNumber = frmDssMenuEtaxMsgSelect.SelNo.NinshoAri Then
                                     Using frmDssEtaxCertShitei As New frmDssEtaxCertShitei With {.ProcessType = frmDssEtaxCertShitei.ProcessTypeCode.MessageBox}
                                         dr = frmDssEtaxCertShitei.ShowDialog(Me)
                                         If dr = System.Windows.Forms.DialogResult.Cancel Then
@@ -498,7 +498,7 @@ Public Class frmDssMain
                                     End Using
 
                                 Else
-                                    etaxCom.IsMessageBoxCertAri = 2
+                                    etaxCom.IsMessageBoxCertAri = DssEtaxCommunication.MsgboxCert.CertNashi
                                 End If
                             Else
                                 Exit Sub

@@ -176,7 +176,7 @@ Public Class frmDssMessageBox
         Try
 
             '表示制限旗の列を追加
-            dgvMessageList.Columns.Insert(0, New DataGridViewBelviRixImageColumn)
+            dgvMessageList.Columns.Insert(Index_VIEW_RESTRICTION, New DataGridViewBelviRixImageColumn)
 
             'CoReports関連の初期化
             corDraw = Nothing
@@ -257,10 +257,9 @@ Public Class frmDssMessageBox
 
             '受信結果と既読は新規作成時の値が2つとも一緒なのでどちらか片方を変える
             If dgvMessageList.RowCount >= 1 Then
-                ' Column 1 is the unread flag because of the inserted image column. Only the grid
-                ' cell changes here. The file's flag is written by SetMsgBoxDetail.
-                If dgvMessageList.Item(1, 0).Value.Equals("未") Then
-                    dgvMessageList.Item(1, 0).Value = "既"
+                ' Only the grid cell changes here. The file's flag is written by SetMsgBoxDetail.
+                If dgvMessageList.Item(Index_UNREAD_FLG, 0).Value.Equals("未") Then
+                    dgvMessageList.Item(Index_UNREAD_FLG, 0).Value = "既"
                 End If
             End If
 
@@ -628,7 +627,7 @@ Public Class frmDssMessageBox
             If optMessageJushin.Checked AndAlso etaxCom.IsLogin Then
                 ' If GetMsgList fails but ErrCode is 0, the else branch still refreshes the list
                 ' from local files.
-                If Not etaxCom.GetMsgList(msgBoxFolderPath, msgFlg, 0, loginData.UserIDNumber) AndAlso etaxCom.ErrCode <> 0 Then
+                If Not etaxCom.GetMsgList(msgBoxFolderPath, msgFlg, 0, loginData.UserIDNumber) AndAlso etaxCom.ErrCode <> DssEtaxCommunication.constOK Then
                     Dim msgDlg As New DssMessageDialog
                     ' Codes 2 and 3, or a module that reports IsEtsuranKahiTaioModule, show the
                     ' service's own message. Any other failure shows the fixed text asking for the
@@ -1164,7 +1163,7 @@ Public Class frmDssMessageBox
         ' The temp files are deleted and CLCComm is cleared even when logout fails. Only the
         ' return value reflects the failure.
         etaxCom.Logout()
-        If etaxCom.ErrCode = 0 Then
+        If etaxCom.ErrCode = DssEtaxCommunication.constOK Then
             etaxCom.IsLogin = False
             result = True
         Else
