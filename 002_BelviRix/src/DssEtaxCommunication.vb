@@ -1362,8 +1362,8 @@ Public Class DssEtaxCommunication
                     m_CLCRequest080 = Me.m_CLCComm.CreateRequest("XU00S080", System.Reflection.Missing.Value)
                     Call SendRequest()
                     '送信済みのための移動
-                    Dim dateTime As String
-                    dateTime = Now.Year.ToString _
+                    Dim strDateTime As String
+                    strDateTime = Now.Year.ToString _
                                & IIf(Now.Month.ToString.Length = 1, "0" & Now.Month.ToString, Now.Month.ToString) _
                                & IIf(Now.Day.ToString.Length = 1, "0" & Now.Day.ToString, Now.Day.ToString) _
                                & IIf(Now.Hour.ToString.Length = 1, "0" & Now.Hour.ToString, Now.Hour.ToString) _
@@ -1371,7 +1371,7 @@ Public Class DssEtaxCommunication
                     Dim copiedName As String
                     ' Same renaming rule as in the demo branch; sendFile must contain ".XTX".
                     copiedName = Microsoft.VisualBasic.Left(sendFile, InStr(UCase(sendFile), ".XTX") - 1) _
-                               & "済" & dateTime & ".XTX"
+                               & "済" & strDateTime & ".XTX"
                     FileCopy(sendFile, copiedName)
                     If System.IO.File.Exists(copiedName) Then
                         System.IO.File.Delete(sendFile)
@@ -2075,18 +2075,18 @@ Public Class DssEtaxCommunication
             Dim i As Integer
             Dim Koume As String() = Nothing
             Dim Value As String() = Nothing
-            Dim m_Res As CLCOMMUNICATIONLib.CLIHttpResponse
+            Dim res As CLCOMMUNICATIONLib.CLIHttpResponse
             Dim VarCount As Integer
             Dim VarFileName As String = ""
 
             ' "00000" is the default meaning no client ID and reads five result items. Any other
             ' value reads six and is written as 納税者番号.
             If KomonsakiNo = "00000" Then
-                m_Res = Me.m_CLCComm.GetResponse     '申請データ送信ファイル選択後の結果データ
+                res = Me.m_CLCComm.GetResponse     '申請データ送信ファイル選択後の結果データ
 
                 VarCount = 5
             Else
-                m_Res = Me.m_CLCComm.GetResponse     '顧問先納税者IDがあったら
+                res = Me.m_CLCComm.GetResponse     '顧問先納税者IDがあったら
 
                 VarCount = 6
             End If
@@ -2095,8 +2095,8 @@ Public Class DssEtaxCommunication
             ReDim Value(VarCount - 1)
 
             For i = 0 To VarCount - 1
-                Koume(i) = m_Res.GetValue("項目見出し", i)
-                Value(i) = m_Res.GetValue("項目内容", i)
+                Koume(i) = res.GetValue("項目見出し", i)
+                Value(i) = res.GetValue("項目内容", i)
 
                 ' The file is named after the item captioned 受付番号. For example, the value " 12345
                 ' " in folder "D" gives "D\12345.TXT". If none of the first VarCount items has
@@ -2119,22 +2119,22 @@ Public Class DssEtaxCommunication
 
             ' Append is False, so earlier content is replaced. The text is written in Shift-JIS,
             ' in INI layout: section [即時通知], then key=value lines.
-            Using sr As New System.IO.StreamWriter(VarFileName, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            Using sw As New System.IO.StreamWriter(VarFileName, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-                sr.WriteLine("[即時通知]")
-                sr.WriteLine("タイトル=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_TITLE)))
-                sr.WriteLine("サブタイトル１=" & Trim(m_Res.GetValue("サブタイトル１")))
-                sr.WriteLine("サブタイトル２=" & Trim(m_Res.GetValue("サブタイトル２")))
-                sr.WriteLine("サブタイトル３=" & Trim(m_Res.GetValue("サブタイトル３")))
+                sw.WriteLine("[即時通知]")
+                sw.WriteLine("タイトル=" & Trim(res.GetValue(ETAX_PRM_NAME_DTL_TITLE)))
+                sw.WriteLine("サブタイトル１=" & Trim(res.GetValue("サブタイトル１")))
+                sw.WriteLine("サブタイトル２=" & Trim(res.GetValue("サブタイトル２")))
+                sw.WriteLine("サブタイトル３=" & Trim(res.GetValue("サブタイトル３")))
 
                 For i = 0 To VarCount - 1
                     ' Keys are numbered from 0. With five items they run from 項目見出し_0 to 項目見出し_4.
-                    sr.WriteLine("項目見出し_" & Trim(CStr(i)) & "=" & Trim(Koume(i)))
-                    sr.WriteLine("項目内容_" & Trim(CStr(i)) & "=" & Trim(Value(i)))
+                    sw.WriteLine("項目見出し_" & Trim(CStr(i)) & "=" & Trim(Koume(i)))
+                    sw.WriteLine("項目内容_" & Trim(CStr(i)) & "=" & Trim(Value(i)))
                 Next
 
-                sr.WriteLine("ステータス=" & Trim(m_Res.GetValue(ETAX_PRM_NAME_DTL_STATUS)))
-                sr.WriteLine("納税者番号=" & KomonsakiNo)
+                sw.WriteLine("ステータス=" & Trim(res.GetValue(ETAX_PRM_NAME_DTL_STATUS)))
+                sw.WriteLine("納税者番号=" & KomonsakiNo)
                 ' 書き込むファイルが既に存在している場合は、上書きする
             End Using
 
@@ -2486,10 +2486,10 @@ Public Class DssEtaxCommunication
 
                             ' The item count is converted to Integer implicitly. A non-numeric
                             ' value throws, and the outer Catch ends the whole list.
-                            Dim idxFukugou As Integer = sdHtml.GetValue(ETAX_PRM_NAME_DTL_ITEM_COUNT, 0)
+                            Dim cntFukugou As Integer = sdHtml.GetValue(ETAX_PRM_NAME_DTL_ITEM_COUNT, 0)
                             Call SetIni(MSGFILE_PRM_SECT_MAIL_DETAIL,
-                                        ETAX_PRM_NAME_DTL_ITEM_COUNT, CStr(idxFukugou), filePath)
-                            For j As Integer = 0 To idxFukugou - 1
+                                        ETAX_PRM_NAME_DTL_ITEM_COUNT, CStr(cntFukugou), filePath)
+                            For j As Integer = 0 To cntFukugou - 1
                                 ' Keys carry the index, for example "メール詳細_詳細編集項目_見出し_0". The
                                 ' count is stored first so a reader knows how many keys to expect.
                                 Call SetIni(MSGFILE_PRM_SECT_MAIL_DETAIL,
@@ -2501,10 +2501,10 @@ Public Class DssEtaxCommunication
 
                             Next
 
-                            Dim idxMpn As Integer = sdHtml.GetValue(ETAX_PRM_NAME_MPT_ITEM_COUNT, 0)
+                            Dim cntMpn As Integer = sdHtml.GetValue(ETAX_PRM_NAME_MPT_ITEM_COUNT, 0)
                             Call SetIni(MSGFILE_PRM_SECT_MAIL_DETAIL,
-                                        ETAX_PRM_NAME_MPT_ITEM_COUNT, CStr(idxMpn), filePath)
-                            For j As Integer = 0 To idxMpn - 1
+                                        ETAX_PRM_NAME_MPT_ITEM_COUNT, CStr(cntMpn), filePath)
+                            For j As Integer = 0 To cntMpn - 1
                                 Call SetIni(MSGFILE_PRM_SECT_MAIL_DETAIL,
                                             ETAX_PRM_NAME_MPT_ITEM_CAPTION & "_" & j, sdHtml.GetValue(ETAX_PRM_NAME_MPT_ITEM_CAPTION, j), filePath)
                                 Call SetIni(MSGFILE_PRM_SECT_MAIL_DETAIL,

@@ -56,7 +56,7 @@ Public Class DssEtaxSigner
     ''' <param name="CspInfoFile">申請手続種別が記載されているiniファイル(フルパス)</param>
     ''' <returns>手続名 ※取得した手続情報の総数</returns>
     ''' <remarks></remarks>
-    Public Function GetCspInfoList(ByVal cspInfofile As String) As CertTypeInfo()
+    Public Function GetCspInfoList(ByVal cspInfoFile As String) As CertTypeInfo()
 
         'ファイルの指定がない場合終了
         If Not File.Exists(CspInfoFile) Then Return Nothing
@@ -138,7 +138,7 @@ Public Class DssEtaxSigner
             m_ObjSigner = New CLXTXSIGNERLib.CLCXtxSignerClass
 
             ' Counts failed card reads; the read is tried at most three times.
-            Dim sn As Integer = 0
+            Dim failureCount As Integer = 0
             Do
                 Try
 
@@ -147,10 +147,10 @@ Public Class DssEtaxSigner
                     Exit Do
                 Catch ex As Exception
 
-                    sn += 1
+                    failureCount += 1
                     ' The third failure is rethrown after two one-second waits, about two seconds
                     ' in all.
-                    If sn >= 3 Then
+                    If failureCount >= 3 Then
                         Throw ex
                     End If
                     ' Sleep blocks the calling thread, so a UI caller freezes during the retries.

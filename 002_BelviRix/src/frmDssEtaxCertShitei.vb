@@ -121,15 +121,15 @@ Public Class frmDssEtaxCertShitei
                 End If
             Case ProcessTypeCode.MessageBox
                 '送信メッセージボックスからの呼びだしだった場合入力された情報の妥当性チェックを行う。
-                Dim cersvce As String = ""
-                ' For file reference cersvce stays empty and the file name and password carry the
+                Dim cspName As String = ""
+                ' For file reference cspName stays empty and the file name and password carry the
                 ' certificate instead.
                 If optICCard.Checked = True Then
-                    cersvce = cspList(cboNinshoServiceName.SelectedIndex).TypeSetInfo
+                    cspName = cspList(cboNinshoServiceName.SelectedIndex).TypeSetInfo
                 End If
                 ' Leading and trailing spaces are removed from the file name and password before
                 ' the check.
-                If loginData.EtaxCmmInstance.ChkMessageBoxAuthority(optICCard.Checked, cersvce, Trim(txtFileName.Text), Trim(txtPassword.Text)) = False Then
+                If loginData.EtaxCmmInstance.ChkMessageBoxAuthority(optICCard.Checked, cspName, Trim(txtFileName.Text), Trim(txtPassword.Text)) = False Then
                     Dim msgCls As New DssMessageDialog
                     msgCls.ShowMessage("ID_010", loginData.EtaxCmmInstance.ErrMessage, "", "", "")
                     ' Exiting before DialogResult is set keeps the dialog open so the user can fix
@@ -233,8 +233,8 @@ InErr:
             End If
             result = True
         Catch ex As Exception
-            Dim errMsg As New DssMessageDialog
-            errMsg.ShowMessage("ID_014", ex.Message(), "", "", "")
+            Dim msgCls As New DssMessageDialog
+            msgCls.ShowMessage("ID_014", ex.Message(), "", "", "")
             result = False
         End Try
         Return result

@@ -1478,8 +1478,8 @@ Public Class frmDssMain
                     ' Only files directly in the temp folder are deleted. Failures are ignored so
                     ' that logout still succeeds.
                     Dim files As String() = Directory.GetFiles(getPath.GetTempFolderPath())
-                    For Each iFile In files
-                        File.Delete(iFile)
+                    For Each sFile In files
+                        File.Delete(sFile)
                     Next
                 Catch ex As Exception
 
@@ -1529,34 +1529,34 @@ Public Class frmDssMain
     Private Function DisplayHelp() As Boolean
 
         'ローカル設定ファイルのパスを格納
-        Dim localSettingPath As String = getPath.GetGlobalSettingINIPath
+        Dim globalSettingPath As String = getPath.GetGlobalSettingINIPath
 
         'ターゲットファイル・イニシャライズ情報取得OK
-        Dim isFIleRead As Boolean = False
+        Dim isHelpDisplayed As Boolean = False
 
         Try
 
             'ファイル無しなら初期位置情報は無し
-            If Not File.Exists(localSettingPath) Then
+            If Not File.Exists(globalSettingPath) Then
 
-                Return isFIleRead
+                Return isHelpDisplayed
 
             End If
 
             'ローカル設定ファイル存在
             'キー"main"の情報が取得できなければ
-            If GetINIFileData(localSettingPath, HelpSectionName, HelpURIKey, helpPath) = False Then
-                Return isFIleRead
+            If GetINIFileData(globalSettingPath, HelpSectionName, HelpURIKey, helpPath) = False Then
+                Return isHelpDisplayed
             End If
 
             'オンラインヘルプファイルパスに飛ぶ（読込み元がURIでも解釈してくれた）
             CommonUtil.OpenWithDefaultProgram(helpPath)
-            isFIleRead = True
+            isHelpDisplayed = True
 
-            Return isFIleRead
+            Return isHelpDisplayed
 
         Catch ex As Exception
-            Return isFIleRead
+            Return isHelpDisplayed
         End Try
 
     End Function

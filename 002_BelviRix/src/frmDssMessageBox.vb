@@ -299,8 +299,8 @@ Public Class frmDssMessageBox
                 End If
 
             Catch ex As Exception
-                Dim msg As New DssMessageDialog
-                msg.ShowMessage("ID_010", ex.Message, "", "", "")
+                Dim msgDlg As New DssMessageDialog
+                msgDlg.ShowMessage("ID_010", ex.Message, "", "", "")
             Finally
                 Me.Enabled = True
                 Me.Cursor = Cursors.Default

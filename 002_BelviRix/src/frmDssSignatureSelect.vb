@@ -1,11 +1,11 @@
 Public Class frmDssSignatureSelect
-    Private data As DssXTXCertData = AppMain.MainForm.certData
+    Private certData As DssXTXCertData = AppMain.MainForm.certData
 
     Private Sub frmDssSignatureSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' The accountant option is checked by default in the designer; with no accountant ID it is
         ' disabled and the taxpayer option is selected instead.
-        If String.IsNullOrEmpty(data.ZeirishiID) Then
+        If String.IsNullOrEmpty(certData.ZeirishiID) Then
             Me.optZeirishi.Enabled = False
             Me.optNozeisha.Checked = True
         Else
@@ -17,9 +17,9 @@ Public Class frmDssSignatureSelect
     Private Sub btnNext_Click(sender As Object, e As EventArgs) Handles btnNext.Click
 
         If Me.optNozeisha.Checked Then
-            data.SigunatureUser = data.NozeishaID
+            certData.SigunatureUser = certData.NozeishaID
         Else
-            data.SigunatureUser = data.ZeirishiID
+            certData.SigunatureUser = certData.ZeirishiID
         End If
 
         ' OK is set only after SigunatureUser has been stored.
