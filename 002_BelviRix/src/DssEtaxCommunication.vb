@@ -5,7 +5,6 @@ Public Class DssEtaxCommunication
 
     Private m_ErrCode As Integer
     Private m_ErrMessage As String
-    Private m_m_ScreenID As String
     Private m_CLCComm As CLCOMMUNICATIONLib.CLCCommunication
     Private m_HttpStatusCD As Integer
     Private m_DemoFlg As Boolean
@@ -2129,8 +2128,8 @@ Public Class DssEtaxCommunication
 
                 For i = 0 To VarCount - 1
                     ' Keys are numbered from 0. With five items they run from 項目見出し_0 to 項目見出し_4.
-                    sw.WriteLine("項目見出し_" & Trim(CStr(i)) & "=" & Trim(Koume(i)))
-                    sw.WriteLine("項目内容_" & Trim(CStr(i)) & "=" & Trim(Value(i)))
+                    sw.WriteLine("項目見出し_" & CStr(i) & "=" & Trim(Koume(i)))
+                    sw.WriteLine("項目内容_" & CStr(i) & "=" & Trim(Value(i)))
                 Next
 
                 sw.WriteLine("ステータス=" & Trim(res.GetValue(ETAX_PRM_NAME_DTL_STATUS)))

@@ -1128,7 +1128,7 @@ Public Class frmDssMessageBox
                     keyNum = StrConv(Mid(line, Len(ArgKey) + 1, numLength), VbStrConv.Narrow, 1041)
                     ' Only the first character of the number is checked, after full-width digits
                     ' are narrowed. Anything outside character codes 47 to 58 stops the scan.
-                    If Asc(StrConv(keyNum, VbStrConv.Narrow, 1041)) < 47 Or Asc(StrConv(keyNum, VbStrConv.Narrow, 1041)) > 58 Then
+                    If Asc(keyNum) < 47 Or Asc(keyNum) > 58 Then
                         Return CInt(maxNum)
                     End If
                     If CInt(maxNum) < CInt(keyNum) Then
